@@ -27,6 +27,10 @@ Public Class Form1
         Next
 
         ReDim buttons(xButtonNumber - 1, yButtonNumber - 1)
+        ' A new board starts with an empty click history, as the first one does.
+        For i As Short = 1 To 5
+            advanceButtonInfos(Nothing)
+        Next
 
         ' The 28-pixel pitch is a 24-pixel button plus 4 of gap, plus a 4-pixel margin, so 10
         ' buttons need 284.
@@ -253,7 +257,7 @@ Public Class Form1
     Private Sub contrast2whiteness(ByVal dist As Short, ByVal contrast As Single, ByVal gridPlace As Point)
         For i As Short = greatest(0, gridPlace.X - 1 - dist) To least(xButtonNumber - 1, gridPlace.X - 1 + dist)
             For j As Short = greatest(0, gridPlace.Y - 1 - dist) To least(yButtonNumber - 1, gridPlace.Y - 1 + dist)
-                Dim shortest As Short = distance(New Point(i, j), gridPlace)
+                Dim shortest As Short = distance(New Point(i + 1, j + 1), gridPlace)
                 If shortest <= dist Then
                     Dim oldColor As Color = buttons(i, j).ForeColor
                     ' Moves each component toward 255 by (1 - shortest / dist) * contrast. With
