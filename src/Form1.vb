@@ -137,10 +137,10 @@ Public Class Form1
         Next
 
         If SameLength.Count > 0 Then
-            result = SameLength(r.Next(0, SameLength.Count - 1))
+            result = SameLength(r.Next(0, SameLength.Count))
             Return result
         ElseIf SmallerLength.Count > 0 Then
-            result = SmallerLength(r.Next(0, SmallerLength.Count - 1))
+            result = SmallerLength(r.Next(0, SmallerLength.Count))
             Return result
         Else
             Return initial
@@ -148,11 +148,11 @@ Public Class Form1
     End Function
 
     Private Function randomLetter() As Char
-        Return Chr(r.Next(97, 122))
+        Return Chr(r.Next(97, 123))
     End Function
 
     Private Function randomColor() As Color
-        Return System.Drawing.Color.FromArgb(r.Next(0, 255), r.Next(0, 255), r.Next(0, 255))
+        Return System.Drawing.Color.FromArgb(r.Next(0, 256), r.Next(0, 256), r.Next(0, 256))
     End Function
 
     Private Function contrastColor(ByVal inColor As Color) As Color
@@ -199,12 +199,13 @@ Public Class Form1
                 End If
             Next
         End While
+        sr.Close()
     End Sub
 
     Private Sub randomColorSet(ByVal number As Short)
         Dim temp As Point
         For i As Short = 1 To number
-            temp = New Point(r.Next(0, xButtonNumber - 1), r.Next(0, yButtonNumber - 1))
+            temp = New Point(r.Next(0, xButtonNumber), r.Next(0, yButtonNumber))
             buttons(temp.X, temp.Y).BackColor = randomColor()
             buttons(temp.X, temp.Y).ForeColor = contrastColor(buttons(temp.X, temp.Y).BackColor)
         Next

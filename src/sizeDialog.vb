@@ -19,10 +19,15 @@ Public Class sizeDialog
     End Property
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' CShort throws on empty, non-numeric or out-of-range text (beyond -32768 to 32767), so
-        ' DialogResult is then never set.
-        _x = CShort(tbX.Text)
-        _y = CShort(tbY.Text)
+        ' Empty, non-numeric, out-of-range (beyond -32768 to 32767) or negative text keeps the
+        ' dialog open.
+        Try
+            _x = CShort(tbX.Text)
+            _y = CShort(tbY.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            Return
+        End Try
+        If _x < 0 OrElse _y < 0 Then Return
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

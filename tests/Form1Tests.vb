@@ -74,7 +74,9 @@ Public Class Form1Tests
     Public Sub FirstClickWhitensTheClickedButtonsText()
         Using form As New Form1
             form.Show()
-            Dim button = Cell(form, 9, 3)
+            ' Under 40 buttons no button is recoloured at random.
+            Answer(Of sizeDialog)(form, "BoardSizeToolStripMenuItem", Sub(d) SetText(d, "tbX", "3"), True)
+            Dim button = Cell(form, 2, 3)
             button.BackColor = Color.FromArgb(0, 0, 0)
             button.ForeColor = Color.FromArgb(100, 100, 100)
             button.PerformClick()
@@ -95,6 +97,15 @@ Public Class Form1Tests
             Assert.NotNull(Cell(form, 5, 3))
             Answer(Of sizeDialog)(form, "BoardSizeToolStripMenuItem", Sub(d) SetText(d, "tbX", "8"), False)
             Assert.Equal(24, Grid(form).Count)
+        End Using
+        ' OK keeps the dialog open on a size that is not a number, too large or negative.
+        Using dialog As New sizeDialog
+            dialog.Show()
+            For Each size In {"abc", "40000", "-3"}
+                SetText(dialog, "tbX", size)
+                dialog.AcceptButton.PerformClick()
+                Assert.NotEqual(DialogResult.OK, dialog.DialogResult)
+            Next
         End Using
     End Sub
 
