@@ -19,8 +19,7 @@ Public Class sizeDialog
     End Property
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Empty, non-numeric, out-of-range (beyond -32768 to 32767) or negative text keeps the
-        ' dialog open.
+        ' Text that is empty, not a number, above 32767 or negative keeps the dialog open.
         Try
             _x = CShort(tbX.Text)
             _y = CShort(tbY.Text)
