@@ -60,14 +60,14 @@ Public Class Form1
         ' Read before the history shifts, so this is the button clicked two clicks ago. Its
         ' contrast (0 to just under 1) times 10 gives a radius of 0 to 10, and an empty slot gives
         ' 0.
-        Dim distance As Short = (10 * contrastQuotient(back2.fColor, back2.bColor))
+        Dim radius As Short = (10 * contrastQuotient(back2.fColor, back2.bColor))
 
         ' Must run before the ripple so back1 holds the clicked button's untouched colors.
         advanceButtonInfos(New buttonInfo(sender.text, sender.BackColor, sender.ForeColor, gridPlace))
 
         ' The floor of 1 keeps shortest / dist from dividing by zero.
-        contrast2whiteness(greatest(distance, 1), contrastQuotient(back1.fColor, back1.bColor), gridPlace)
-        backWash(greatest(distance, 1), gridPlace, bright(opposite(back3.bColor)))
+        contrast2whiteness(greatest(radius, 1), contrastQuotient(back1.fColor, back1.bColor), gridPlace)
+        backWash(greatest(radius, 1), gridPlace, bright(opposite(back3.bColor)))
         wordPlacement(gridPlace)
         ' Runs after backWash so the restored colors are not blended over.
         restore3back()
@@ -88,14 +88,14 @@ Public Class Form1
         ' click to each edge inclusive. With 10 rows and Y = 3, up fits 3 letters and down fits 10
         ' - 3 + 1 = 8, so words stay on the grid.
         If Not back4.letter = Nothing Then
-            Dim xToTop As Short = gridplace.Y
-            Dim xToLeft As Short = gridplace.X
-            Dim xToBottom As Short = yButtonNumber - gridplace.Y + 1
-            Dim xToRight As Short = xButtonNumber - gridplace.X + 1
-            displayWord(gridplace, lookup(back4.letter, xToTop), "up")
-            displayWord(gridplace, lookup(back4.letter, xToLeft), "left")
-            displayWord(gridplace, lookup(back4.letter, xToBottom), "down")
-            displayWord(gridplace, lookup(back4.letter, xToRight), "right")
+            Dim upLength As Short = gridplace.Y
+            Dim leftLength As Short = gridplace.X
+            Dim downLength As Short = yButtonNumber - gridplace.Y + 1
+            Dim rightLength As Short = xButtonNumber - gridplace.X + 1
+            displayWord(gridplace, lookup(back4.letter, upLength), "up")
+            displayWord(gridplace, lookup(back4.letter, leftLength), "left")
+            displayWord(gridplace, lookup(back4.letter, downLength), "down")
+            displayWord(gridplace, lookup(back4.letter, rightLength), "right")
         End If
     End Sub
 
@@ -203,11 +203,11 @@ Public Class Form1
     End Sub
 
     Private Sub randomColorSet(ByVal number As Short)
-        Dim temp As Point
+        Dim cell As Point
         For i As Short = 1 To number
-            temp = New Point(r.Next(0, xButtonNumber), r.Next(0, yButtonNumber))
-            buttons(temp.X, temp.Y).BackColor = randomColor()
-            buttons(temp.X, temp.Y).ForeColor = contrastColor(buttons(temp.X, temp.Y).BackColor)
+            cell = New Point(r.Next(0, xButtonNumber), r.Next(0, yButtonNumber))
+            buttons(cell.X, cell.Y).BackColor = randomColor()
+            buttons(cell.X, cell.Y).ForeColor = contrastColor(buttons(cell.X, cell.Y).BackColor)
         Next
     End Sub
 
@@ -225,19 +225,19 @@ Public Class Form1
                     ' averaged with shortest parts of the old color, giving half at 1 and a
                     ' quarter at 3. On the rim, the old color, newColor and black are averaged.
                     If shortest <= dist AndAlso shortest > 0 Then
-                        Dim Stack As New List(Of Color)
-                        Stack.Add(buttons(i, j).BackColor)
-                        Stack.Add(newColor)
+                        Dim colorsToBlend As New List(Of Color)
+                        colorsToBlend.Add(buttons(i, j).BackColor)
+                        colorsToBlend.Add(newColor)
                         ' shortest is a whole number, so this means shortest = dist.
                         If Math.Abs(shortest - dist) < 0.5 Then
-                            Stack.Add(Color.Black)
+                            colorsToBlend.Add(Color.Black)
                         Else
                             For k As Short = 1 To shortest - 1
-                                Stack.Add(buttons(i, j).BackColor)
+                                colorsToBlend.Add(buttons(i, j).BackColor)
                             Next
 
                         End If
-                        buttons(i, j).BackColor = blend(Stack)
+                        buttons(i, j).BackColor = blend(colorsToBlend)
                     End If
                 Next
             Next
@@ -299,10 +299,10 @@ Public Class Form1
     End Function
     
     Private Sub BoardSizeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BoardSizeToolStripMenuItem.Click
-        Dim Settings As New sizeDialog
-        If Settings.ShowDialog = Windows.Forms.DialogResult.OK Then
-            xButtonNumber = Settings.x
-            yButtonNumber = Settings.y
+        Dim dialog As New sizeDialog
+        If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            xButtonNumber = dialog.x
+            yButtonNumber = dialog.y
         End If
         ' Runs even on cancel, re-randomizing the board at the current size.
         initializeButtonGrid()
@@ -310,11 +310,11 @@ Public Class Form1
     End Sub
 
     Private Sub SourceDictionaryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SourceDictionaryToolStripMenuItem.Click
-        Dim words As New addTextDialog
-        If words.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim dialog As New addTextDialog
+        If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' CR and LF split separately, so each CRLF leaves an empty string, which is stored
             ' once.
-            For Each line As String In words.words.Split(vbCrLf.ToCharArray())
+            For Each line As String In dialog.words.Split(vbCrLf.ToCharArray())
                 For Each word As String In line.Split(" ")
                     If Not wordList.Contains(word) Then
                         wordList.Add(word)
