@@ -124,7 +124,6 @@ Public Class Form1
 
     Private Function lookup(ByVal initial As Char, ByVal length As Short) As String
         Dim SameLength, SmallerLength As New List(Of String)
-        Dim result As String
 
         For Each item In wordList
             If item.StartsWith(initial) Then
@@ -137,11 +136,9 @@ Public Class Form1
         Next
 
         If SameLength.Count > 0 Then
-            result = SameLength(r.Next(0, SameLength.Count))
-            Return result
+            Return SameLength(r.Next(0, SameLength.Count))
         ElseIf SmallerLength.Count > 0 Then
-            result = SmallerLength(r.Next(0, SmallerLength.Count))
-            Return result
+            Return SmallerLength(r.Next(0, SmallerLength.Count))
         Else
             Return initial
         End If
@@ -295,7 +292,7 @@ Public Class Form1
     End Function
 
     Private Function colorVectorPicker(ByVal c1 As Color, ByVal c2 As Color, ByVal midpoint As Single) As Color
-        Return Color.FromArgb(CInt((CDec(c2.R) - CDec(c1.R)) * CDec(midpoint) + CDec(c1.R)), CInt((CDec(c2.G) - CDec(c1.G)) * CDec(midpoint) + CDec(c1.G)), CInt((CDec(c2.B) - CDec(c1.B)) * CDec(midpoint) + CDec(c1.B)))
+        Return Color.FromArgb((CDec(c2.R) - c1.R) * CDec(midpoint) + c1.R, (CDec(c2.G) - c1.G) * CDec(midpoint) + c1.G, (CDec(c2.B) - c1.B) * CDec(midpoint) + c1.B)
     End Function
     
     Private Sub BoardSizeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BoardSizeToolStripMenuItem.Click
